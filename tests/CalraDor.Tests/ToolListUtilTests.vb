@@ -2,8 +2,16 @@ Imports System.IO
 Imports Microsoft.Win32
 
 Public Class ToolListUtilTests
+    Implements IDisposable
 
-    Private Shared Sub SetToolListFilePath(ByVal path As String)
+    Private ReadOnly original As Object = Registry.GetValue("HKEY_CURRENT_USER\Software\PriroRel", "ToolListFilePath", "")
+
+    ''' <summary>Gives the user's tool list value back.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SetToolListFilePath(original)
+    End Sub
+
+    Private Shared Sub SetToolListFilePath(ByVal path As Object)
         Using key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\PriroRel\")
             key.SetValue("ToolListFilePath", path)
         End Using
