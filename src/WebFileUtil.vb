@@ -57,16 +57,16 @@ Public Class WebFileUtil
                 System.Net.WebRequest.DefaultWebProxy = Nothing
                 System.Windows.Forms.Application.DoEvents()
 
-                Dim wc As New System.Net.WebClient()
-                System.Windows.Forms.Application.DoEvents()
+                Using wc As New System.Net.WebClient()
+                    System.Windows.Forms.Application.DoEvents()
 
-                wc.Proxy = Nothing
-                System.Windows.Forms.Application.DoEvents()
+                    wc.Proxy = Nothing
+                    System.Windows.Forms.Application.DoEvents()
 
-                wc.DownloadFile(strWebUrl, strLocalFilePath)
-                System.Windows.Forms.Application.DoEvents()
+                    wc.DownloadFile(strWebUrl, strLocalFilePath)
+                    System.Windows.Forms.Application.DoEvents()
 
-                wc.Dispose()
+                End Using
             Else
                 My.Computer.Network.DownloadFile(strWebUrl, strLocalFilePath, "", "", False, 10000, True)
             End If

@@ -85,7 +85,7 @@ Public Class WebUtil
 
             Dim htmlDoc As HTMLDocument = Nothing
             Dim iframeCol As IHTMLElementCollection = Nothing
-            Dim iframe As HTMLFrameElement
+            Dim iframe As HTMLIFrame
 
             ' This requires a loaded document. If Document is Nothing, the exception is caught and
             ' logged.

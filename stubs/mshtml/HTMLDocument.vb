@@ -12,7 +12,7 @@ Public Interface IHTMLElementCollection
     Inherits IEnumerable
 End Interface
 
-''' <summary>A frame or iframe element.</summary>
-Public Interface HTMLFrameElement
+''' <summary>An iframe element.</summary>
+Public Interface HTMLIFrame
     Property src As String
 End Interface
