@@ -1,6 +1,4 @@
-Imports System
 Imports System.Text.RegularExpressions
-Imports System.Net.Sockets
 
 Imports System.Runtime.InteropServices
 
@@ -71,7 +69,7 @@ Public Class WebUtil
     ''' <summary>
     ''' UrlMkSetSessionOptionを呼ぶ
     ''' </summary>
-    <System.Runtime.InteropServices.DllImport("urlmon.dll", CharSet:=System.Runtime.InteropServices.CharSet.Ansi)>
+    <DllImport("urlmon.dll", CharSet:=CharSet.Ansi)>
     Private Shared Function UrlMkSetSessionOption(ByVal dwOption As Int32, ByVal str As String,
         ByVal nLength As Int32, ByVal dwReserved As Int32) As Int32
     End Function
@@ -96,7 +94,7 @@ Public Class WebUtil
             For Each iframe In iframeCol
                 ' Blanking src stops each iframe's content, while iframes without a src are left
                 ' alone. DoEvents lets the browser apply each change.
-                If (CStr(iframe.src) <> "") Then
+                If (iframe.src <> "") Then
                     iframe.src = ""
                     Application.DoEvents()
                 End If
